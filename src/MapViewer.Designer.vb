@@ -1,0 +1,7 @@
+Partial Class MapViewer
+	Inherits Control
+
+	Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+		MyBase.Dispose(disposing)
+	End Sub
+End Class
