@@ -20,7 +20,7 @@ Public Class Flag
         Get
             ' The getter reads the localized name by ID, so a set value only reaches the base. The
             ' label gets the localized text.
-            Return Languages(Me.ID)
+            Return Languages.Item(Me.ID)
         End Get
         Set(ByVal value As String)
             MyBase.Name = value

@@ -46,7 +46,7 @@ Public Class MapCity
         Get
             Dim id As String = Me.ID
             If (id IsNot Nothing) Then
-                Return Languages(id)
+                Return Languages.Item(id)
             Else
                 Return MyBase.Name
             End If

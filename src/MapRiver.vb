@@ -22,7 +22,7 @@ Public Class MapRiver : Inherits MapElement
     ''' </summary>
     Public Overrides Property Name() As String
         Get
-            Return Languages(ID)
+            Return Languages.Item(ID)
         End Get
         Set(ByVal value As String)
             MyBase.Name = value

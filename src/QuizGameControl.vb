@@ -148,8 +148,7 @@ Public Class QuizGameControl
                         Application.DoEvents()
                         ' The next question is generated before the score is updated and the end
                         ' of the exercise is checked.
-                        Dim ar As IAsyncResult = BeginInvoke(New MethodInvoker(AddressOf GenerateCurrentQuestion))
-                        EndInvoke(ar)
+                        Invoke(New MethodInvoker(AddressOf GenerateCurrentQuestion))
                         g.UpdateScore()
                         ' No questions left means the exercise is over: the timer stops and the
                         ' dated score goes to the best-scores dialog.
