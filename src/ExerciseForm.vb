@@ -7,9 +7,9 @@ Public Class ExerciseForm
     Inherits BaseForm
 
     Private ReadOnly _gameControl As GameControl
-    Private WithEvents btnRestart As New CButton
-    Private WithEvents btnTopScores As New CButton
-    Private WithEvents btnClose As New CButton
+    Friend WithEvents btnRestart As New CButton
+    Friend WithEvents btnTopScores As New CButton
+    Friend WithEvents btnClose As New CButton
 
     Protected Sub New(ByVal gameControl As GameControl)
         _gameControl = gameControl

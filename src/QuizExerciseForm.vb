@@ -5,7 +5,7 @@
 Public Class QuizExerciseForm
     Inherits ExerciseForm
 
-    Private ReadOnly lblQuestion As New Label
+    Friend ReadOnly lblQuestion As New Label
 
     Public Sub New()
         MyBase.New(New QuizGameControl)

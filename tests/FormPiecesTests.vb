@@ -1,0 +1,53 @@
+Imports System.Reflection
+
+Public Class FormPiecesTests
+
+    Private Class TranslatedForm
+        Inherits BaseForm
+
+        Friend ReadOnly Known As New Label With {.Text = "designer"}
+        Friend ReadOnly Unknown As New Label With {.Text = "designer"}
+
+        Protected Overrides Sub CreateTranslatableObjects(ByVal d As Dictionary(Of Object, Object))
+            d(Known) = "LANG_1"
+            d(Unknown) = "NO_SUCH_TEXT"
+            d(Me) = "LANG_11"
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub Translate_SetsKnownTextsAndKeepsTheDesignersText()
+        StartProgram()
+        Using form As New TranslatedForm
+            form.Translate()
+            Assert.Equal("Start", form.Known.Text)
+            Assert.Equal("designer", form.Unknown.Text)
+            Assert.Equal("High Scores", form.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CButton_RaisesClickButtonAreaForAReleaseOverIt()
+        Using button As New CButton With {.Size = New Size(100, 40)}
+            Dim raised As New List(Of Point)
+            AddHandler button.ClickButtonArea, Sub(sender, e) raised.Add(e.Location)
+            Dim onMouseUp As MethodInfo = GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance)
+            For Each location As Point In New Point() {New Point(10, 10), New Point(150, 10)}
+                onMouseUp.Invoke(button, New Object() {New MouseEventArgs(MouseButtons.Left, 1, location.X, location.Y, 0)})
+            Next
+            Assert.Equal(New Point() {New Point(10, 10)}, raised)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CButton_FillsItsShapeWithTheGradient()
+        Using button As New CButton With {.Size = New Size(100, 40), .Text = ""}, bitmap As New Bitmap(100, 40)
+            button.Corners.All = 8
+            button.ColorFillBlend = New cBlendItems With {.iColor = New Color() {Color.Red, Color.Blue}, .iPoint = New Single() {0, 1}}
+            button.DrawToBitmap(bitmap, New Rectangle(0, 0, 100, 40))
+            Dim top As Color = bitmap.GetPixel(50, 3), bottom As Color = bitmap.GetPixel(50, 36)
+            Assert.True(top.R > top.B AndAlso bottom.B > bottom.R, top.ToString & " " & bottom.ToString)
+        End Using
+    End Sub
+
+End Class

@@ -1,0 +1,76 @@
+Public Class MainMenuTests
+
+    <Fact>
+    Public Sub Start_ShowsTheWorldPartsAndTheFirstPartsExercisesInEnglish()
+        Using menu As MainMenuForm = OpenMainMenu()
+            Assert.Equal(7, menu.dgrWorldParts.RowCount)
+            Assert.Equal(1, menu.dgrExercises.RowCount)
+            Assert.Equal("Europe: countries, capitals, the Alps and the Danube", menu.dgrExercises.Rows(0).Cells(0).Value)
+            Assert.Equal("---", menu.dgrExercises.Rows(0).Cells(3).Value)
+            Assert.Equal("Start", menu.cmdStart.Text)
+            Assert.Equal("About / Settings", menu.btnAbout.Text)
+            Assert.NotNull(menu.PictureBox2.Image)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClickOnTheRegionPicture_SelectsTheWorldPartUnderThePointer()
+        Dim clicks As New Dictionary(Of String, Point) From {
+            {"EUR", New Point(500, 50)}, {"NOR", New Point(150, 60)}, {"SYD", New Point(260, 180)},
+            {"AFR", New Point(520, 160)}, {"ASI", New Point(700, 60)}, {"AUS", New Point(850, 180)},
+            {"*", New Point(20, 240)}}
+        Using menu As MainMenuForm = OpenMainMenu()
+            For Each click As KeyValuePair(Of String, Point) In clicks
+                ClickOn(menu.PictureBox2, click.Value)
+                Assert.Equal(click.Key, Program.Settings.WorldParts(menu.dgrWorldParts.CurrentCellAddress.Y).ID)
+                Assert.Equal(Program.Settings.Exercises.Item(click.Key).Count, menu.dgrExercises.RowCount)
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SettingsDialog_SwitchesToSwedishAndSavesTheSettings()
+        Try
+            Using menu As MainMenuForm = OpenMainMenu()
+                WhenShown(Of frmAbout)(
+                    Sub(about)
+                        about.cboLanguage.SelectedItem = Languages.AvailableLanguages.First(Function(l) l.ID = "sv")
+                        about.cboTopMenu.Text = "Top"
+                        about.cbSoundEffects.Checked = False
+                        about.btnOK.PerformClick()
+                    End Sub)
+                menu.btnAbout.PerformClick()
+                ThrowIfFailed()
+
+                Assert.Equal("Starta", menu.cmdStart.Text)
+                Assert.Equal("Avsluta", menu.cmdExit.Text)
+                Assert.Equal("Europa: länder, huvudstäder, Alperna och Donau", menu.dgrExercises.Rows(0).Cells(0).Value)
+                ' Swedish has no text of its own for Paris: the English one is used.
+                Assert.Equal("Paris", Languages.Item("PARIS"))
+                Dim saved As Settings = Settings.FromFile()
+                Assert.Equal("sv", saved.CurrentLanguageID)
+                Assert.True(saved.TopMenu)
+                Assert.False(saved.SoundEffects)
+            End Using
+        Finally
+            Program.Settings.CustomSettings.SoundEffects = True
+            StartProgram()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SettingsDialog_Cancel_KeepsTheLanguage()
+        Using menu As MainMenuForm = OpenMainMenu()
+            WhenShown(Of frmAbout)(
+                Sub(about)
+                    about.cboLanguage.SelectedItem = Languages.AvailableLanguages.First(Function(l) l.ID = "sv")
+                    about.btnCancel.PerformClick()
+                End Sub)
+            menu.btnAbout.PerformClick()
+            ThrowIfFailed()
+            Assert.Equal("en", Languages.Current.ID)
+            Assert.Equal("Start", menu.cmdStart.Text)
+        End Using
+    End Sub
+
+End Class
