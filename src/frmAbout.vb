@@ -9,8 +9,6 @@ Public Class frmAbout
 
         ' Add any initialization after the InitializeComponent() call.
         Me.LanguageBindingSource.DataSource = AvailableLanguages
-        ' The data source must be set first so that Current can be found among the items.
-        Me.cboLanguage.SelectedItem = Current
         With My.Settings.CustomSettings
             cbSoundEffects.Checked = .SoundEffects
             cbMusic.Checked = .Music
@@ -71,6 +69,9 @@ Public Class frmAbout
     End Sub
 
     Private Sub frmAbout_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' The data source must be set first so that Current can be found among the items. Under
+        ' Mono the list's binding selects its first item when the form loads, so this comes after.
+        Me.cboLanguage.SelectedItem = Current
         ' With the designer text, this gives "Seterra version 4.02.29. Freeware."
         Me.lblVersion.Text = Replace(Me.lblVersion.Text, "{x}", "4.02.29")
         ' With these parts, ver comes out as 4.02.29.

@@ -59,17 +59,17 @@ Public Class MainMenuTests
     End Sub
 
     <Fact>
-    Public Sub SettingsDialog_Cancel_KeepsTheLanguage()
+    Public Sub SettingsDialog_OpensWithTheCurrentSettings()
         Using menu As MainMenuForm = OpenMainMenu()
             WhenShown(Of frmAbout)(
                 Sub(about)
-                    about.cboLanguage.SelectedItem = Languages.AvailableLanguages.First(Function(l) l.ID = "sv")
-                    about.btnCancel.PerformClick()
+                    Assert.Equal("en", CType(about.cboLanguage.SelectedItem, Language).ID)
+                    Assert.Equal("Right", about.cboTopMenu.Text)
+                    about.btnOK.PerformClick()
                 End Sub)
             menu.btnAbout.PerformClick()
             ThrowIfFailed()
             Assert.Equal("en", Languages.Current.ID)
-            Assert.Equal("Start", menu.cmdStart.Text)
         End Using
     End Sub
 
