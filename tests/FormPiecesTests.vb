@@ -50,4 +50,20 @@ Public Class FormPiecesTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TopScoreForm_ShowsThePlaceTheScoreAndTheTimeWhole()
+        StartProgram()
+        Using form As New ExerciseTopScoreForm
+            form.Scores = New List(Of Score)
+            form.ScoreInEdit = New Score With {.Value = 100, .Time = New TimeSpan(2, 5, 5)}
+            form.Show()
+            Application.DoEvents()
+            Dim style As DataGridViewCellStyle = form.dgvScores.RowsDefaultCellStyle
+            For Each cell As DataGridViewCell In New DataGridViewCell() {form.dgvScores.Rows(9).Cells(0), form.dgvScores.Rows(0).Cells(2), form.dgvScores.Rows(0).Cells(3)}
+                Assert.True(cell.OwningColumn.Width >= TextRenderer.MeasureText(CStr(cell.FormattedValue), style.Font).Width + style.Padding.Horizontal, CStr(cell.FormattedValue))
+            Next
+            Assert.Equal("125:05", form.dgvScores.Rows(0).Cells(3).FormattedValue)
+        End Using
+    End Sub
+
 End Class
