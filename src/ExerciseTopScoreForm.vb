@@ -22,12 +22,14 @@ Public Class ExerciseTopScoreForm
         Dim rowCount = Math.Max(10, Me.Scores.Count)
         dgvScores.RowCount = rowCount
         ' Mono sizes AllCells columns without the cells' padding and so cuts their values short.
-        ' Each is kept at least as wide as its widest value and that padding.
+        ' Each is kept at least as wide as its widest value and that padding, and sized again,
+        ' since Mono does not widen a column to a raised minimum until it sizes it.
         Dim style = dgvScores.RowsDefaultCellStyle
         For Each column In New DataGridViewColumn() {colRowNumber, colScoreValue, colTime}
             For Each row As DataGridViewRow In dgvScores.Rows
                 column.MinimumWidth = Math.Max(column.MinimumWidth, TextRenderer.MeasureText(CStr(row.Cells(column.Index).FormattedValue), style.Font).Width + style.Padding.Horizontal)
             Next
+            dgvScores.AutoResizeColumn(column.Index)
         Next
     End Sub
 

@@ -53,17 +53,22 @@ Public Class FormPiecesTests
     <Fact>
     Public Sub TopScoreForm_ShowsThePlaceTheScoreAndTheTimeWhole()
         StartProgram()
-        Using form As New ExerciseTopScoreForm
-            form.Scores = New List(Of Score)
-            form.ScoreInEdit = New Score With {.Value = 100, .Time = New TimeSpan(2, 5, 5)}
-            form.Show()
-            Application.DoEvents()
-            Dim style As DataGridViewCellStyle = form.dgvScores.RowsDefaultCellStyle
-            For Each cell As DataGridViewCell In New DataGridViewCell() {form.dgvScores.Rows(9).Cells(0), form.dgvScores.Rows(0).Cells(2), form.dgvScores.Rows(0).Cells(3)}
-                Assert.True(cell.OwningColumn.Width >= TextRenderer.MeasureText(CStr(cell.FormattedValue), style.Font).Width + style.Padding.Horizontal, CStr(cell.FormattedValue))
-            Next
-            Assert.Equal("125:05", form.dgvScores.Rows(0).Cells(3).FormattedValue)
-        End Using
+        ' Opened as the Top scores button opens it (the list only), then as the end of an
+        ' exercise does (a score in edit).
+        For Each inEdit As Boolean In New Boolean() {False, True}
+            Dim score As New Score With {.Value = 100, .Time = New TimeSpan(2, 5, 5)}
+            Using form As New ExerciseTopScoreForm
+                form.Scores = If(inEdit, New List(Of Score), New List(Of Score) From {score})
+                If inEdit Then form.ScoreInEdit = score
+                form.Show()
+                Application.DoEvents()
+                Dim style As DataGridViewCellStyle = form.dgvScores.RowsDefaultCellStyle
+                For Each cell As DataGridViewCell In New DataGridViewCell() {form.dgvScores.Rows(9).Cells(0), form.dgvScores.Rows(0).Cells(2), form.dgvScores.Rows(0).Cells(3)}
+                    Assert.True(cell.OwningColumn.Width >= TextRenderer.MeasureText(CStr(cell.FormattedValue), style.Font).Width + style.Padding.Horizontal, inEdit & " " & CStr(cell.FormattedValue))
+                Next
+                Assert.Equal("125:05", form.dgvScores.Rows(0).Cells(3).FormattedValue)
+            End Using
+        Next
     End Sub
 
 End Class
