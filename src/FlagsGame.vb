@@ -97,7 +97,7 @@ Public Class FlagsGame
         Flags.Clear()
 
         'Determine how many flags can be added to the grid
-        Dim maxFlags As Integer = MaximumRows * MaximumColumns
+        Dim maxFlags As Integer = CInt(MaximumRows) * MaximumColumns
 
         'Add a flag randomnly if there's less flags than the max number of possible flags
         While flagPool.Count > 0

@@ -45,7 +45,9 @@ Public Class FlagsGameControl
             If question Is Nothing Then
                 _questionRect.Size = SizeF.Empty
             Else
-                _questionRect.Size = question.GetTextSize(CreateGraphics, _questionFont)
+                Using g As Graphics = CreateGraphics()
+                    _questionRect.Size = question.GetTextSize(g, _questionFont)
+                End Using
                 ' The text gets 5 pixels of padding sideways and 1 up and down. The 3 pixel
                 ' spacing above covers this padding when invalidating.
                 _questionRect.Inflate(5, 1)
@@ -113,7 +115,7 @@ Public Class FlagsGameControl
         If currentGame IsNot Nothing Then
             Dim colCount As Byte = currentGame.MaximumColumns
             Dim rowCount As Byte = currentGame.MaximumRows
-            Dim flagCount As Integer = rowCount * colCount
+            Dim flagCount As Integer = CInt(rowCount) * colCount
 
             Dim flags As List(Of Flag) = currentGame.Flags
             Dim numFlags As Integer = flags.Count
@@ -288,8 +290,9 @@ Public Class FlagsGameControl
 
     Private Sub PaintInternal(ByVal g As Graphics)
 
-        Dim b As Brush = New SolidBrush(Color.FromArgb(255, 230, 230, 230))
-        g.FillRectangle(b, g.ClipBounds)
+        Using b As Brush = New SolidBrush(Color.FromArgb(255, 230, 230, 230))
+            g.FillRectangle(b, g.ClipBounds)
+        End Using
     End Sub
 
     Protected Overrides Sub OnMouseDown(ByVal e As System.Windows.Forms.MouseEventArgs)

@@ -168,13 +168,14 @@ Public Class Game
 		Dim solved As List(Of GameQuestion) = Me.QuestionsSolved
 		' The score is the number of solved questions as a percentage of all answers given on the
 		' solved questions and the current one. Example: 3 solved with 1, 2 and 1 answers plus 1
-		' answer on the current question gives 3 / 5 * 100 = 60.
+		' answer on the current question gives 3 / 5 * 100 = 60. A current question that is already
+		' solved is counted once, among the solved ones.
 		Dim num1 As Integer = solved.Count
 
 		' Add up the total number of answers given by solved questions.
 		Dim current As GameQuestion = Me.CurrentQuestion
 		Dim num2 As Integer
-		If current Is Nothing Then
+		If current Is Nothing OrElse solved.Contains(current) Then
 			num2 = 0
 		Else
 			num2 = current.Answers.Count

@@ -7,6 +7,9 @@ Partial Class GameControl
 			If Not Me.WrongAnswerLabel Is Nothing Then
 				Me.WrongAnswerLabel.Dispose()
 			End If
+			Me.Timer.Dispose()
+			Me.CorrectAnswerTimer.Dispose()
+			Me.WrongAnswerTimer.Dispose()
 		End If
 		MyBase.Dispose(disposing)
 	End Sub

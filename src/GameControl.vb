@@ -198,16 +198,18 @@ Partial Public Class GameControl
 	''' Gets the top score form repository connected to the current exercise in the game.
 	''' </summary>
 	Friend Function GetTopScoreForm() As ExerciseTopScoreForm
-		' If the reference is no longer alive, create a new form.
-		If _topScoresFormRef.IsAlive = False Then
+		' If the reference is no longer alive, create a new form. The target is read once, so a
+		' collection between a check and the read cannot return Nothing.
+		Dim form As ExerciseTopScoreForm = DirectCast(_topScoresFormRef.Target, ExerciseTopScoreForm)
+		If form Is Nothing Then
 			' Create a new form, load it with scores, and set it as the target for the reference.
-			Dim form As New ExerciseTopScoreForm()
+			form = New ExerciseTopScoreForm()
 			form.Scores = Seterra.Scores.GetScores(Me.Game.Exercise.ExerciseID)
 			_topScoresFormRef.Target = form
 		End If
 
 		' Return the form.
-		Return DirectCast(_topScoresFormRef.Target, ExerciseTopScoreForm)
+		Return form
 	End Function
 
 End Class

@@ -151,10 +151,12 @@ Public Class GameLabel
 					Dim size As SizeF = Me.GetSize(g)
 					' Shrinks the font by one point until the text fits strictly inside the
 					' bounds. The smaller font is stored, so later paints start from it and it
-					' never grows back. If the text cannot fit at 1 point, the next Font
-					' constructor gets a size of 0 or less and throws.
+					' never grows back; the label owns the font it replaces and disposes it. If
+					' the text cannot fit at 1 point, the next Font constructor gets a size of 0
+					' or less and throws.
 					Do While size.Width >= labelBounds.Width OrElse size.Height >= labelBounds.Height
 						Me.Font = New Font(labelFont.FontFamily, labelFont.Size - 1)
+						labelFont.Dispose()
 						labelFont = Me.Font
 						size = Me.GetSize(g)
 					Loop

@@ -150,6 +150,8 @@ Public Class GameTimer
             Return _label
         End Get
         Set(ByVal value As GameLabel)
+            ' The timer owns its label, so the one it replaces is released.
+            If _label IsNot Nothing AndAlso _label IsNot value Then _label.Dispose()
             _label = value
         End Set
     End Property

@@ -23,7 +23,7 @@ Public Class Geometry
         If Angle > 90 OrElse Angle < -90 Then
             ' Distance between s1 and p is the shortest
             Return Refp.Length
-        ElseIf (Angle = 0) Then
+        ElseIf (Angle = 0) AndAlso Refp.Length <= RelS.Length Then
             ' p is on s1 - s2
             Return 0
         Else

@@ -61,6 +61,9 @@ Public Class Language
                                         Console.WriteLine("TextID not found")
                                     End If
                                 Case "DefaultTranslation"
+                                    ' An empty element has no text node: reading on would
+                                    ' pass the Text end tag.
+                                    If .IsEmptyElement Then Exit Select
                                     ' Moves onto the text node inside the element before
                                     ' reading its content.
                                     .Read()

@@ -207,12 +207,13 @@ Public Class MainMenuForm
     End Sub
 
     ''' <summary>
-    ''' Needs a current exercise. An unhandled type leaves ExerciseForm as Nothing and nothing is
-    ''' shown.
+    ''' Does nothing without a current exercise. An unhandled type leaves ExerciseForm as Nothing
+    ''' and nothing is shown.
     ''' </summary>
     Private Sub StartExercise()
         Dim Exercise As Exercise = CurrentExercise
         Dim ExerciseForm As ExerciseForm = Nothing
+        If Exercise Is Nothing Then Return
         Select Case Exercise.Type
             Case ExerciseType.Map
                 Dim Game As New MapGame(Exercise)
@@ -243,16 +244,18 @@ Public Class MainMenuForm
         End Select
 
         ' Using disposes the form after the modal dialog closes. Invalidate makes the grid pick up
-        ' a best score changed by ScoreAdded. Me.Show runs even when showing the dialog throws.
+        ' a best score changed by ScoreAdded. An error while showing the dialog is shown to the
+        ' user, and the grid and Me.Show are refreshed even then.
         If ExerciseForm IsNot Nothing Then
             Try
                 Using ExerciseForm
                     ExerciseForm.ShowDialog()
                 End Using
-                dgrExercises.Invalidate()
             Catch ex As Exception
                 Console.WriteLine(ex.ToString)
+                MsgBox(ex.Message)
             Finally
+                dgrExercises.Invalidate()
                 Me.Show()
             End Try
         End If
@@ -291,7 +294,7 @@ Public Class MainMenuForm
         ' The panel is reloaded only while it is visible. The URL carries the language ID and the
         ' settings ID.
         If WebBrowser1.Visible Then
-            WebBrowser1.Url = New Uri("http://www2.mapquiz.example/default.aspx?l=" & My.Settings.CustomSettings.CurrentLanguageID & "&ver=" & HttpUtility.UrlEncode("4.02") & "." & HttpUtility.UrlEncode(Replace("29", " ", "") & "&id=" & CStr(My.Settings.CustomSettings.ID)))
+            WebBrowser1.Url = New Uri("http://www2.mapquiz.example/default.aspx?l=" & My.Settings.CustomSettings.CurrentLanguageID & "&ver=" & HttpUtility.UrlEncode("4.02") & "." & HttpUtility.UrlEncode(Replace("29", " ", "")) & "&id=" & CStr(My.Settings.CustomSettings.ID))
         End If
     End Sub
 
@@ -395,7 +398,7 @@ Public Class MainMenuForm
     End Sub
 
     Private Sub dgrWorldParts_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles dgrWorldParts.KeyPress
-        MsgBox(e.KeyChar)
+        Debug.WriteLine(e.KeyChar)
     End Sub
 
     Private Sub dgrWorldParts_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles dgrWorldParts.KeyDown

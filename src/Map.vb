@@ -98,42 +98,45 @@ Public Class Map
                                     map.AreaGroups.Add(group)
                                 End If
                                 'Read points
-                                Do
-                                    'Get point
-                                    reader.Read()
-                                    ' Reads child nodes until the current node is named
-                                    ' MapArea again, which is the closing tag. Nodes with any
-                                    ' other name are passed over.
-                                    Select Case (reader.Name)
-                                        Case "MapPoint"
-                                            Dim p As New MapPoint
-                                            'Get latitude
-                                            reader.MoveToAttribute("Lat")
-                                            ' Coordinates are stored as whole millionths of a
-                                            ' degree, so "45500000" becomes 45.5. Val yields 0
-                                            ' for text that does not start with a number.
-                                            p.Latitude = Val(reader.ReadContentAsString) / 1000000
-                                            'Get longitude
-                                            reader.MoveToAttribute("Long")
-                                            p.Longitude = Val(reader.ReadContentAsString) / 1000000
-                                            'Add point to area
-                                            area.BorderPoints.Add(p)
-                                        ' A MapArea with no MapAreatype child keeps a Nothing
-                                        ' type. RefreshRegion skips such areas when it builds
-                                        ' paths.
-                                        Case "MapAreatype"
-                                            ' Steps from the MapAreatype element onto its text
-                                            ' node, whose content is the type.
-                                            reader.Read()
-                                            Dim areaTypeID As String = reader.ReadContentAsString
-                                            Select Case areaTypeID
-                                                Case "LAND"
-                                                Case "WATER"
-                                            End Select
-                                            'Get areatype
-                                            area.AreaType = areaTypeID
-                                    End Select
-                                Loop Until reader.Name = "MapArea"
+                                reader.MoveToElement()
+                                If Not reader.IsEmptyElement Then
+                                    Do
+                                        'Get point
+                                        reader.Read()
+                                        ' Reads child nodes until the current node is named
+                                        ' MapArea again, which is the closing tag. Nodes with any
+                                        ' other name are passed over.
+                                        Select Case (reader.Name)
+                                            Case "MapPoint"
+                                                Dim p As New MapPoint
+                                                'Get latitude
+                                                reader.MoveToAttribute("Lat")
+                                                ' Coordinates are stored as whole millionths of a
+                                                ' degree, so "45500000" becomes 45.5. Val yields 0
+                                                ' for text that does not start with a number.
+                                                p.Latitude = Val(reader.ReadContentAsString) / 1000000
+                                                'Get longitude
+                                                reader.MoveToAttribute("Long")
+                                                p.Longitude = Val(reader.ReadContentAsString) / 1000000
+                                                'Add point to area
+                                                area.BorderPoints.Add(p)
+                                            ' A MapArea with no MapAreatype child keeps a Nothing
+                                            ' type. RefreshRegion skips such areas when it builds
+                                            ' paths.
+                                            Case "MapAreatype"
+                                                ' Steps from the MapAreatype element onto its text
+                                                ' node, whose content is the type.
+                                                reader.Read()
+                                                Dim areaTypeID As String = reader.ReadContentAsString
+                                                Select Case areaTypeID
+                                                    Case "LAND"
+                                                    Case "WATER"
+                                                End Select
+                                                'Get areatype
+                                                area.AreaType = areaTypeID
+                                        End Select
+                                    Loop Until reader.Name = "MapArea"
+                                End If
                                 'Add area to group
                                 group.Areas.Add(area)
 
@@ -149,30 +152,33 @@ Public Class Map
                                     map.Ranges.Add(rangeObj)
                                 End If
                                 'Read points
-                                Do
-                                    'Get point
-                                    reader.Read()
-                                    If (reader.Name = "MapPoint") Then
-                                        Dim p As New MapPoint
-                                        'Get latitude
-                                        reader.MoveToAttribute("Lat")
-                                        p.Latitude = Val(reader.ReadContentAsString) / 1000000
-                                        'Get longitude
-                                        reader.MoveToAttribute("Long")
-                                        p.Longitude = Val(reader.ReadContentAsString) / 1000000
-                                        'Add point to area
-                                        area.BorderPoints.Add(p)
-                                    ElseIf (reader.Name = "MapAreatype") Then
+                                reader.MoveToElement()
+                                If Not reader.IsEmptyElement Then
+                                    Do
+                                        'Get point
                                         reader.Read()
-                                        Dim areaTypeID As String = reader.ReadContentAsString
-                                        Select Case areaTypeID
-                                            Case "LAND"
-                                            Case "WATER"
-                                        End Select
-                                        'Get areatype
-                                        area.AreaType = areaTypeID
-                                    End If
-                                Loop Until reader.Name = "Range"
+                                        If (reader.Name = "MapPoint") Then
+                                            Dim p As New MapPoint
+                                            'Get latitude
+                                            reader.MoveToAttribute("Lat")
+                                            p.Latitude = Val(reader.ReadContentAsString) / 1000000
+                                            'Get longitude
+                                            reader.MoveToAttribute("Long")
+                                            p.Longitude = Val(reader.ReadContentAsString) / 1000000
+                                            'Add point to area
+                                            area.BorderPoints.Add(p)
+                                        ElseIf (reader.Name = "MapAreatype") Then
+                                            reader.Read()
+                                            Dim areaTypeID As String = reader.ReadContentAsString
+                                            Select Case areaTypeID
+                                                Case "LAND"
+                                                Case "WATER"
+                                            End Select
+                                            'Get areatype
+                                            area.AreaType = areaTypeID
+                                        End If
+                                    Loop Until reader.Name = "Range"
+                                End If
                                 ' Ranges default to LAND when the file gives no type, unlike
                                 ' MapArea elements.
                                 If (String.IsNullOrEmpty(area.AreaType)) Then area.AreaType = "LAND"
@@ -193,24 +199,27 @@ Public Class Map
                                     river.ID = riverID
                                     map.Rivers.Add(river)
                                 End If
-                                Do
-                                    reader.Read()
-                                    If (reader.Name = "MapPoint") Then
-                                        Dim p As New MapPoint
-                                        'Get latitude
-                                        reader.MoveToAttribute("Lat")
-                                        p.Latitude = Val(reader.ReadContentAsString) / 1000000
-                                        'Get longitude
-                                        reader.MoveToAttribute("Long")
-                                        p.Longitude = Val(reader.ReadContentAsString) / 1000000
-                                        'Add point
-                                        river.ControlPoints.Add(p)
-                                        ' The same MapPoint instance goes into this branch's
-                                        ' Points and into the river's ControlPoints.
-                                        ' ControlPoints spans all branches of the river.
-                                        branch.Points.Add(p)
-                                    End If
-                                Loop Until reader.Name = "River"
+                                reader.MoveToElement()
+                                If Not reader.IsEmptyElement Then
+                                    Do
+                                        reader.Read()
+                                        If (reader.Name = "MapPoint") Then
+                                            Dim p As New MapPoint
+                                            'Get latitude
+                                            reader.MoveToAttribute("Lat")
+                                            p.Latitude = Val(reader.ReadContentAsString) / 1000000
+                                            'Get longitude
+                                            reader.MoveToAttribute("Long")
+                                            p.Longitude = Val(reader.ReadContentAsString) / 1000000
+                                            'Add point
+                                            river.ControlPoints.Add(p)
+                                            ' The same MapPoint instance goes into this branch's
+                                            ' Points and into the river's ControlPoints.
+                                            ' ControlPoints spans all branches of the river.
+                                            branch.Points.Add(p)
+                                        End If
+                                    Loop Until reader.Name = "River"
+                                End If
                                 river.Branches.Add(branch)
                         End Select
                     Case Xml.XmlNodeType.EndElement

@@ -164,8 +164,9 @@ Public Class MapCity
         Using ctl As New Control
             Using g As Graphics = ctl.CreateGraphics
                 ' Rebuilt after _x and _y change so that RegionToInvalidate follows the new
-                ' position.
-                Region = New Region(New Rectangle(_x - (_label.GetSize(g).Width + 5.0), _y - 20, _x + (_label.GetSize(g).Width + 5.0), _y + 20))
+                ' position. The old region is released first.
+                If (Region IsNot Nothing) Then Region.Dispose()
+                Region = New Region(New Rectangle(_x - (_label.GetSize(g).Width + 5.0), _y - 20, 2 * (_label.GetSize(g).Width + 5.0), 40))
             End Using
         End Using
     End Sub

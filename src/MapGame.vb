@@ -589,7 +589,7 @@ Public Class MapGame
             If e.Status <> GameElementStatus.Default Then
                 Dim dist As Nullable(Of Double) = e.GetDistance(point)
                 ' Only cities closer than 200 can be hit. Rivers and ranges have no such cut-off.
-                If dist.HasValue And dist.Value < 200 Then
+                If dist.HasValue AndAlso dist.Value < 200 Then
                     If distance.HasValue Then
                         If dist.Value < distance.Value Then
                             distance = dist

@@ -57,7 +57,9 @@ Public Class MapGameControl
             ' Only the size changes here. The location is set by OnMouseMove.
             _questionRect.Size = SizeF.Empty
         Else
-            _questionRect.Size = currentQuestion.GetTextSize(CreateGraphics, _questionFont)
+            Using g As Graphics = CreateGraphics()
+                _questionRect.Size = currentQuestion.GetTextSize(g, _questionFont)
+            End Using
             ' Inflate pads the box and also shifts it up and left. For example, an 80x20 text
             ' at (100,50) becomes a 90x22 box at (95,49).
             _questionRect.Inflate(5, 1)
@@ -543,7 +545,10 @@ Public Class MapGameControl
             Return
         End If
 
-        Dim labelSize As SizeF = label.GetSize(CreateGraphics())
+        Dim labelSize As SizeF
+        Using g As Graphics = CreateGraphics()
+            labelSize = label.GetSize(g)
+        End Using
         Dim labelCenter As PointF = New PointF(CSng(mapControl.VisibleArea.Longitude2Pixel(_wrongAnswerLocation.Latitude, _wrongAnswerLocation.Longitude)), _
             CSng(mapControl.VisibleArea.Latitude2Pixel(_wrongAnswerLocation.Latitude)))
 
@@ -599,7 +604,10 @@ Public Class MapGameControl
 
         If Not _lastWrongElement Is Nothing Then
             WrongAnswerLabel.Text = _lastWrongElement.Name
-            Dim labelSize As SizeF = WrongAnswerLabel.GetSize(CreateGraphics)
+            Dim labelSize As SizeF
+            Using g As Graphics = CreateGraphics()
+                labelSize = WrongAnswerLabel.GetSize(g)
+            End Using
 
             labelBounds = New RectangleF(center.X - labelSize.Width / 2, center.Y - labelSize.Height / 2, labelSize.Width, labelSize.Height)
             ' Five more pixels of padding go on the sides. For example, a 60x16 text gives a

@@ -214,22 +214,21 @@ Public Class MapRiver : Inherits MapElement
 
             Dim bg As Color = BackColor
 
-            Dim p As New Pen(bg, 2)
-            g.SmoothingMode = SmoothingMode.HighQuality
-            ' Limits how far joints spike out at sharp bends.
-            p.MiterLimit = 1
+            Using p As New Pen(bg, 2)
+                g.SmoothingMode = SmoothingMode.HighQuality
+                ' Limits how far joints spike out at sharp bends.
+                p.MiterLimit = 1
 
-            SyncLock SyncRoot
-                For Each b As MapRiverBranch In Branches
-                    Dim gp As GraphicsPath = b.GraphicsPath
-                    If (gp IsNot Nothing) Then
-                        p.Color = b.BackColor
-                        g.DrawPath(p, gp)
-                    End If
-                Next
-            End SyncLock
-
-            p.Dispose()
+                SyncLock SyncRoot
+                    For Each b As MapRiverBranch In Branches
+                        Dim gp As GraphicsPath = b.GraphicsPath
+                        If (gp IsNot Nothing) Then
+                            p.Color = b.BackColor
+                            g.DrawPath(p, gp)
+                        End If
+                    Next
+                End SyncLock
+            End Using
         Catch ex As Exception
             Console.WriteLine(ex.ToString)
         End Try

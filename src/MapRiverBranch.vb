@@ -74,8 +74,9 @@ Public Class MapRiverBranch
                 If (pixelPoints.Count > 0) Then
                     Dim curveSettings As Settings = My.Settings.CustomSettings
                     ' Curves or straight segments are chosen by the user settings each time the
-                    ' path is rebuilt.
-                    If (curveSettings.UseCurves) Then
+                    ' path is rebuilt. A curve needs two points, so a single point is added as a
+                    ' line.
+                    If (curveSettings.UseCurves) AndAlso pixelPoints.Count > 1 Then
                         .AddCurve(pixelPoints.ToArray(), curveSettings.CurveTension)
                     Else
                         .AddLines(pixelPoints.ToArray())

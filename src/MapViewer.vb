@@ -75,6 +75,7 @@ Public Class MapViewer
 		_visibleArea.Width = ClientSize.Width
 		_visibleArea.Height = ClientSize.Height
 		RefreshGraphicsValues()
+		MyBase.OnSizeChanged(e)
 	End Sub
 
 	Public Sub RefreshGraphicsValues()

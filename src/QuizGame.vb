@@ -161,9 +161,9 @@ Public Class QuizGame
                 End If
             Next
 
-            ' Fills the other slots with distinct countries chosen at random. This loop only ends
-            ' if QuizCountries holds at least NumberOfAnswers countries.
-            While otherOptions.Count > 0
+            ' Fills the other slots with distinct countries chosen at random, until every country
+            ' is an option. With fewer countries than slots, the last free slots stay Nothing.
+            While otherOptions.Count > 0 AndAlso NumberOfAnswers - otherOptions.Count < QuizCountries.Count
                 Dim currentCI = QuizCountries.IndexOf(c)
                 Dim ci As Integer = currentCI
                 Dim c2 As QuizCountry = c
@@ -209,15 +209,15 @@ Public Class QuizGame
 
     Private Sub PaintAnswerOptions(ByVal g As Graphics)
         For Each c In Me.AnswerOptions
-            c.Paint(g)
+            If c IsNot Nothing Then c.Paint(g)
         Next
     End Sub
 
     Public Overrides Function HitTest(ByVal point As PointF, ByVal typeFilter As System.Type) As GameHitTest
-        ' Returns the first option containing the point, or Nothing.
+        ' Returns the first option containing the point, or Nothing. Empty slots are passed over.
         Dim hr As GameHitTest = Nothing
         For Each c In AnswerOptions
-            If c.Contains(point) Then
+            If c IsNot Nothing AndAlso c.Contains(point) Then
                 hr = New GameHitTest(c, point, 0)
                 Return hr
             End If

@@ -72,12 +72,16 @@ Public Class QuizGameControl
         Dim qc As QuizCountry = Nothing
         Dim d = 3.0F
 
-        For Each c In (TryCast(Game, QuizGame)).AnswerOptions
-            If c.Contains(e.Location) Then
-                qc = c
-            End If
+        ' Without a game there are no options, and before the first question the slots are empty.
+        Dim quiz As QuizGame = TryCast(Game, QuizGame)
+        If quiz IsNot Nothing Then
+            For Each c In quiz.AnswerOptions
+                If c IsNot Nothing AndAlso c.Contains(e.Location) Then
+                    qc = c
+                End If
 
-        Next
+            Next
+        End If
         ' Found options never take the hover highlight, and leaving all options keeps the last
         ' highlight.
         If qc IsNot Nothing Then

@@ -112,13 +112,13 @@ Public Structure VisibleArea
         Dim sngLatitudeDown As Double = Me.MinLatitude
 
         ' Pick the latitude nearest the equator inside the range, where a parallel is widest, so
-        ' the min and max longitudes cover the widest row. If either bound is exactly 0, no branch
-        ' matches and row 0 is used.
+        ' the min and max longitudes cover the widest row. A bound of exactly 0 is the equator row;
+        ' if both are 0, no branch matches and row 0 is used.
         If sngLatitudeUp > 0 AndAlso sngLatitudeDown < 0 Then ' De bägge latituderna är olika tecken
             intLatitude2Pixel = Me.Latitude2Pixel(0)
-        ElseIf sngLatitudeUp > 0 AndAlso sngLatitudeDown > 0 Then ' De bägge latituderna är positiva
+        ElseIf sngLatitudeUp > 0 AndAlso sngLatitudeDown >= 0 Then ' De bägge latituderna är positiva
             intLatitude2Pixel = Me.Latitude2Pixel(sngLatitudeDown)
-        ElseIf sngLatitudeUp < 0 AndAlso sngLatitudeDown < 0 Then ' De bägge latituderna är negativa
+        ElseIf sngLatitudeUp <= 0 AndAlso sngLatitudeDown < 0 Then ' De bägge latituderna är negativa
             intLatitude2Pixel = Me.Latitude2Pixel(sngLatitudeUp)
         End If
 

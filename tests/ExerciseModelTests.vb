@@ -28,6 +28,21 @@ Public Class ExerciseModelTests
     End Sub
 
     <Fact>
+    Public Sub UpdateScore_CountsASolvedCurrentQuestionOnce()
+        StartProgram()
+        Using game As New FlagsGame(Program.Settings.Exercises.GetExerciseFromID("AFR_FLAGS"))
+            game.GenerateCurrentQuestion()
+            Dim question As GameQuestion = game.CurrentQuestion
+            question.Answers.Add(New GameAnswer(question.Element))
+            question.UpdateCorrectAnswer()
+            ' Solved, and still current until the next question is generated.
+            Assert.Contains(question, game.QuestionsSolved)
+            game.UpdateScore()
+            Assert.Equal(100, game.Score.Value)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Settings_MapThreeLetterLanguageCodes()
         Dim settings As New Settings
         settings.CurrentLanguageID = "SWE"

@@ -45,6 +45,7 @@ Public Class FlagsExerciseTests
 
     <Fact>
     Public Sub RestartAndTopScoresButtons_StartAgainAndListTheSavedScores()
+        Dim control As GameControl = Nothing
         Using menu As MainMenuForm = OpenMainMenu()
             Scores.AddScore(New Score With {.ExerciseID = "AFR_FLAGS", .PlayerName = "Earlier", .Value = 50, .Date = Now})
             SelectWorldPart(menu, "AFR")
@@ -69,10 +70,27 @@ Public Class FlagsExerciseTests
                             scoreForm.btnOK.PerformClick()
                         End Sub)
                     form.btnTopScores.PerformClick()
+                    control = form.GameControl
                     form.btnClose.PerformClick()
                 End Sub)
             menu.cmdStart.PerformClick()
             ThrowIfFailed()
+        End Using
+        ' The closed window's clock stops with it.
+        Assert.False(control.Timer.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub FlagsGame_StartsAndResetsWithAGridOfMoreThan255Cells()
+        StartProgram()
+        Dim game As New FlagsGame(Program.Settings.Exercises.GetExerciseFromID("AFR_FLAGS"))
+        Using control As New FlagsGameControl With {.Size = New Size(800, 600)}
+            game.MaximumColumns = 20
+            game.MaximumRows = 15
+            game.Reset()
+            control.Game = game
+            Assert.Equal(6, game.Flags.Count)
+            Assert.False(game.Flags.First().Bounds.IsEmpty)
         End Using
     End Sub
 

@@ -1,3 +1,5 @@
+Imports System.Reflection
+
 Public Class MainMenuTests
 
     <Fact>
@@ -71,6 +73,45 @@ Public Class MainMenuTests
             ThrowIfFailed()
             Assert.Equal("en", Languages.Current.ID)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub RegionWithoutExercises_StartsNothingAndAKeyOpensNoDialog()
+        Using menu As MainMenuForm = OpenMainMenu()
+            SelectWorldPart(menu, "NOR")
+            Assert.Equal(0, menu.dgrExercises.RowCount)
+            Dim dialogs As New List(Of String)
+            Dim poll As New Timer With {.Interval = 50}
+            AddHandler poll.Tick,
+                Sub()
+                    For Each dialog As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f IsNot menu AndAlso f.Visible).ToList()
+                        dialogs.Add(dialog.Text)
+                        dialog.Close()
+                    Next
+                End Sub
+            poll.Start()
+            menu.cmdStart.PerformClick()
+            Dim onKeyPress As MethodInfo = GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance)
+            onKeyPress.Invoke(menu.dgrWorldParts, New Object() {New KeyPressEventArgs("a"c)})
+            poll.Dispose()
+            Assert.Empty(dialogs)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Texts_AnEmptyDefaultTranslationLosesNoOtherText()
+        Dim file As String = IO.Path.Combine(Program.Settings.FilesPath, "Texts.xml")
+        Dim texts As String = IO.File.ReadAllText(file)
+        Try
+            IO.File.WriteAllText(file, texts.Replace("<Text TextID=""LANG_3"">", "<Text TextID=""EMPTY""><DefaultTranslation /></Text><Text TextID=""LANG_3"">"))
+            StartProgram()
+            Assert.Equal("Start", Languages.Item("LANG_1"))
+            Assert.Equal("Exit", Languages.Item("LANG_3"))
+            Assert.Null(Languages.Item("EMPTY"))
+        Finally
+            IO.File.WriteAllText(file, texts)
+            StartProgram()
+        End Try
     End Sub
 
 End Class

@@ -10,6 +10,14 @@ Public Class MapExerciseTests
                     Dim game As MapGame = control.Game
                     Assert.Equal("Europe: countries, capitals, the Alps and the Danube", form.Text)
                     Assert.StartsWith("Click on ", game.CurrentQuestion.Text)
+                    ' A city's repaint region lies around the city.
+                    Using g As Graphics = control.CreateGraphics()
+                        For Each city As MapCity In game.Cities
+                            Dim bounds As RectangleF = city.Region.GetBounds(g)
+                            Assert.InRange(bounds.X + bounds.Width / 2, city.X - 1, city.X + 1)
+                            Assert.InRange(bounds.Y + bounds.Height / 2, city.Y - 1, city.Y + 1)
+                        Next
+                    End Using
                     WhenShown(Of ExerciseTopScoreForm)(Sub(scoreForm) SaveScore(scoreForm, "Tester"))
                     Do While game.CurrentQuestion IsNot Nothing
                         Dim element As GameElement = game.CurrentQuestion.Element
@@ -91,6 +99,31 @@ Public Class MapExerciseTests
             menu.cmdStart.PerformClick()
             ThrowIfFailed()
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub MapFile_ReadsAnEmptyAreaAndARiverOfOnePoint()
+        StartProgram()
+        Dim file As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(file, "<Map><MapArea MapAreaID=""EMPTY"" /><MapArea MapAreaID=""NEXT""><MapAreatype>LAND</MapAreatype>" &
+            "<MapPoint Lat=""45000000"" Long=""5000000"" /></MapArea><River RiverID=""SHORT""><MapPoint Lat=""46000000"" Long=""6000000"" /></River></Map>")
+        Try
+            Dim map As Map = Map.FromFile(file)
+            Assert.Empty(map.FindGroup("EMPTY").Areas.Single().BorderPoints)
+            Assert.Single(map.FindGroup("NEXT").Areas.Single().BorderPoints)
+            Dim area As New VisibleArea With {.Width = 400, .Height = 400, .MinLatitude = 40, .MaxLatitude = 50, .MidLongitude = 5}
+            Dim branch As MapRiverBranch = map.FindRiver("SHORT").Branches.Single()
+            branch.RefreshGraphicsPath(area)
+            Assert.True(branch.Contains(New PointF(area.Longitude2Pixel(46, 6), area.Latitude2Pixel(46)), 1))
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SegmentDistance_PastTheFarEndIsTheDistanceToThatEnd()
+        Assert.Equal(1.0, Geometry.GetDistance(New PointF(3, 0), New PointF(0, 0), New PointF(2, 0)))
+        Assert.Equal(0.0, Geometry.GetDistance(New PointF(1, 0), New PointF(0, 0), New PointF(2, 0)))
     End Sub
 
 End Class

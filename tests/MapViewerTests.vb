@@ -11,6 +11,12 @@ Public Class MapViewerTests
             Dim insideFrance As IEnumerable(Of Integer) = PointsInside(viewer, map.FindGroup("FRA")).Select(Function(p) bitmap.GetPixel(p.X, p.Y).ToArgb())
             Assert.Contains(landColour, insideFrance)
             Assert.NotEqual(landColour, bitmap.GetPixel(400, 350).ToArgb())
+
+            ' A new size reaches the viewer's Resize handlers, and with them its repaint.
+            Dim resized As Boolean = False
+            AddHandler viewer.Resize, Sub() resized = True
+            viewer.Size = New Size(400, 200)
+            Assert.True(resized)
         End Using
     End Sub
 

@@ -43,4 +43,36 @@ Public Class QuizExerciseTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub QuizGame_WithFewerCountriesThanRowsLeavesTheLastRowsEmpty()
+        StartProgram()
+        Dim few As New Exercise With {.ExerciseID = "FEW", .Type = ExerciseType.Quiz}
+        few.QuizCountries.AddRange(Program.Settings.Exercises.Item("*").Single().QuizCountries.Take(3))
+        Using form As New QuizExerciseForm
+            form.Game = New QuizGame(few)
+            Dim game As QuizGame = CType(form.Game, QuizGame)
+            Assert.True(Task.Run(AddressOf game.GenerateCurrentQuestion).Wait(5000))
+            Assert.Equal(3, game.AnswerOptions.Where(Function(o) o IsNot Nothing).Distinct().Count())
+            form.GameControl.RefreshGameGraphicsValues()
+            Dim emptyRow As RectangleF = game.CounterLabels(game.AnswerOptions.IndexOf(Nothing)).Bounds
+            ClickOn(form.GameControl, Point.Round(New PointF(emptyRow.Right + 5, emptyRow.Y + 5)))
+            Using bitmap As New Bitmap(form.GameControl.Width, form.GameControl.Height)
+                form.GameControl.DrawToBitmap(bitmap, New Rectangle(Point.Empty, bitmap.Size))
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub QuizControl_TakesTheMouseWithNoGameOrBeforeTheFirstQuestion()
+        StartProgram()
+        Using control As New QuizGameControl With {.Size = New Size(400, 400)}
+            ClickOn(control, New Point(100, 100))
+        End Using
+        Using form As New QuizExerciseForm
+            form.Game = New QuizGame(Program.Settings.Exercises.Item("*").Single())
+            ClickOn(form.GameControl, New Point(100, 100))
+            Assert.Null(form.Game.CurrentQuestion)
+        End Using
+    End Sub
+
 End Class

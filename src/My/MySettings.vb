@@ -127,8 +127,9 @@ Namespace My
 						End If
 						' remove old registry entry
 						Dim regKey As Microsoft.Win32.RegistryKey
-						regKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software")
-						regKey = regKey.OpenSubKey("Seterra", True)
+						Using softwareKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software")
+							regKey = softwareKey.OpenSubKey("Seterra", True)
+						End Using
 						If regKey IsNot Nothing Then
 							Dim languageCode As String
 							languageCode = CStr(regKey.GetValue("Language", "-"))
@@ -137,6 +138,7 @@ Namespace My
 								regKey.DeleteValue("Language")
 								_customSettings.Save()
 							End If
+							regKey.Close()
 						End If
 						Dim commandLine2 As String
 						For Each commandLine2 In Environment.GetCommandLineArgs
@@ -160,7 +162,7 @@ Namespace My
 		Public Const VERSIONMAJOR As String = "4.02"
 		Public Const VERSIONMINOR As String = "29"
 		Public Const MAX_LATITUTE As Int32 = 90
-		Public Const MIN_LATITUTE As Int32 = 90
+		Public Const MIN_LATITUTE As Int32 = -90
 
 	End Class
 End Namespace
