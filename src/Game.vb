@@ -170,28 +170,28 @@ Public Class Game
 		' solved questions and the current one. Example: 3 solved with 1, 2 and 1 answers plus 1
 		' answer on the current question gives 3 / 5 * 100 = 60. A current question that is already
 		' solved is counted once, among the solved ones.
-		Dim num1 As Integer = solved.Count
+		Dim solvedCount As Integer = solved.Count
 
 		' Add up the total number of answers given by solved questions.
 		Dim current As GameQuestion = Me.CurrentQuestion
-		Dim num2 As Integer
+		Dim answerCount As Integer
 		If current Is Nothing OrElse solved.Contains(current) Then
-			num2 = 0
+			answerCount = 0
 		Else
-			num2 = current.Answers.Count
+			answerCount = current.Answers.Count
 		End If
 		For Each question As GameQuestion In solved
-			num2 += question.Answers.Count
+			answerCount += question.Answers.Count
 		Next question
 
 		' Determine the score.
-		If num2 = 0 Then
+		If answerCount = 0 Then
 			' No answers yet gives a score of 0 instead of dividing by zero.
 			Me.Score.Value = 0
 		Else
 			' "/" is floating-point division. CInt rounds to the nearest integer, so 2 / 3 * 100 =
 			' 66.67 becomes 67.
-			Me.Score.Value = CInt(num1 / num2 * 100)
+			Me.Score.Value = CInt(solvedCount / answerCount * 100)
 		End If
 	End Sub
 
