@@ -140,10 +140,9 @@ Namespace My
 							End If
 							regKey.Close()
 						End If
-						Dim commandLine2 As String
-						For Each commandLine2 In Environment.GetCommandLineArgs
-							If Left(commandLine2, 4) = "lang" Or Left(commandLine2, 5) = "/lang" Then
-								_customSettings.CurrentLanguageID = Right(commandLine2, 2)
+						For Each commandLine As String In Environment.GetCommandLineArgs
+							If Left(commandLine, 4) = "lang" Or Left(commandLine, 5) = "/lang" Then
+								_customSettings.CurrentLanguageID = Right(commandLine, 2)
 							End If
 						Next
 					Catch ex As Exception
