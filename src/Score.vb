@@ -7,13 +7,13 @@ Imports System.Globalization
 Public Class Score
 	Implements IComparable(Of Score)
 
-	Private Const S As String = "|"
+	Private Const Separator As String = "|"
 	Private _exerciseID As String
 	Private _playerName As String
 	Private _value As Int32
 	Private _time As TimeSpan
 	Private _date As Date
-	Public Shared ReadOnly ElementName As Object = "Score"
+	Public Shared ReadOnly ElementName As String = "Score"
 
 	' these constitute the cryptographic key
 	Private Shared ReadOnly IV As Byte() = New Byte(7) {1, 2, 3, 4, 5, 6, 7, 8}
@@ -85,21 +85,21 @@ Public Class Score
 	Public Function GetCode() As String
 		Dim st As New Text.StringBuilder
 		st.Append(ExerciseID)
-		st.Append(S)
+		st.Append(Separator)
 		st.Append(PlayerName)
-		st.Append(S)
+		st.Append(Separator)
 		st.Append(Value.ToString("N0"))
-		st.Append(S)
+		st.Append(Separator)
 		st.Append(CInt(Time.TotalSeconds).ToString("N0"))
-		st.Append(S)
+		st.Append(Separator)
 		st.Append([Date].Year.ToString)
-		st.Append(S)
+		st.Append(Separator)
 		st.Append([Date].Month.ToString)
-		st.Append(S)
+		st.Append(Separator)
 		st.Append([Date].Day.ToString)
-		st.Append(S)
+		st.Append(Separator)
 		st.Append([Date].Hour.ToString)
-		st.Append(S)
+		st.Append(Separator)
 		st.Append([Date].Minute.ToString)
 
 		Return st.ToString
@@ -145,7 +145,7 @@ Public Class Score
 	End Function
 
 	Public Sub Save(ByRef xmlW As XmlTextWriter)
-		xmlW.WriteStartElement(CStr(ElementName))
+		xmlW.WriteStartElement(ElementName)
 		xmlW.WriteAttributeString("ExerciseID", ExerciseID)
 		xmlW.WriteAttributeString("Name", PlayerName)
 		xmlW.WriteAttributeString("Score", Value.ToString("N0"))
