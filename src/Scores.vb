@@ -75,13 +75,13 @@ Public Class Scores
 	End Function
 
 	Public Shared Sub AddScore(ByVal score As Score)
-		Dim highScores As String = FilePath
-		If File.Exists(highScores) Then
+		Dim scoresPath As String = FilePath
+		If File.Exists(scoresPath) Then
 
 			Using sw As New StringWriter
 				Using xmlW As New XmlTextWriter(sw)
 					xmlW.Formatting = Formatting.Indented
-					Using xmlR As New Xml.XmlTextReader(highScores)
+					Using xmlR As New Xml.XmlTextReader(scoresPath)
 						xmlR.XmlResolver = Nothing
 						While xmlR.Read = True
 							Select Case xmlR.NodeType
@@ -107,14 +107,14 @@ Public Class Scores
 						End While
 					End Using
 				End Using
-				IO.File.WriteAllText(highScores, sw.ToString)
+				IO.File.WriteAllText(scoresPath, sw.ToString)
 			End Using
 		Else
 			Dim directoryName As String = DirectoryPath
 			If Not Directory.Exists(directoryName) Then
 				Directory.CreateDirectory(directoryName)
 			End If
-			Using xmlW As New XmlTextWriter(highScores, System.Text.Encoding.UTF8)
+			Using xmlW As New XmlTextWriter(scoresPath, System.Text.Encoding.UTF8)
 				xmlW.Formatting = Formatting.Indented
 
 				xmlW.WriteStartDocument()
