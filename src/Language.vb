@@ -42,8 +42,6 @@ Public Class Language
 
         Dim dictFile As String = Path.Combine(My.Settings.FilesPath, "Texts.xml")
 
-        Dim defDict As Language = Languages.[Default]
-
         Using reader As XmlTextReader = New XmlTextReader(dictFile)
             ' With no resolver, external DTDs and entities are not fetched.
             reader.XmlResolver = Nothing
