@@ -294,7 +294,7 @@ Public Class MainMenuForm
         ' The panel is reloaded only while it is visible. The URL carries the language ID and the
         ' settings ID.
         If WebBrowser1.Visible Then
-            WebBrowser1.Url = New Uri("http://www2.mapquiz.example/default.aspx?l=" & My.Settings.CustomSettings.CurrentLanguageID & "&ver=" & HttpUtility.UrlEncode("4.02") & "." & HttpUtility.UrlEncode(Replace("29", " ", "")) & "&id=" & CStr(My.Settings.CustomSettings.ID))
+            WebBrowser1.Url = New Uri("http://www2.mapquiz.example/default.aspx?l=" & My.Settings.CustomSettings.CurrentLanguageID & "&ver=" & HttpUtility.UrlEncode(My.MySettings.VERSIONMAJOR) & "." & HttpUtility.UrlEncode(Replace(My.MySettings.VERSIONMINOR, " ", "")) & "&id=" & My.Settings.CustomSettings.ID)
         End If
     End Sub
 

@@ -73,9 +73,9 @@ Public Class frmAbout
         ' Mono the list's binding selects its first item when the form loads, so this comes after.
         Me.cboLanguage.SelectedItem = Current
         ' With the designer text, this gives "Seterra version 4.02.29. Freeware."
-        Me.lblVersion.Text = Replace(Me.lblVersion.Text, "{x}", "4.02.29")
+        Me.lblVersion.Text = Replace(Me.lblVersion.Text, "{x}", My.MySettings.VERSIONMAJOR & "." & My.MySettings.VERSIONMINOR)
         ' With these parts, ver comes out as 4.02.29.
-        Me.WebBrowser1.Url = New Uri("http://www2.mapquiz.example/about.aspx?l=" & My.Settings.CustomSettings.CurrentLanguageID & "&ver=" & HttpUtility.UrlEncode("4.02") & "." & HttpUtility.UrlEncode(Replace("29", " ", "")) & "&id=" & My.Settings.CustomSettings.ID)
+        Me.WebBrowser1.Url = New Uri("http://www2.mapquiz.example/about.aspx?l=" & My.Settings.CustomSettings.CurrentLanguageID & "&ver=" & HttpUtility.UrlEncode(My.MySettings.VERSIONMAJOR) & "." & HttpUtility.UrlEncode(Replace(My.MySettings.VERSIONMINOR, " ", "")) & "&id=" & My.Settings.CustomSettings.ID)
     End Sub
 
     Private Sub btnOK_ClickButtonArea(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnOK.ClickButtonArea
