@@ -380,7 +380,7 @@ Public Class MainMenuForm
         Next
     End Sub
 
-    Private Sub btnAbout_ClickButtonArea_1(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnAbout.ClickButtonArea
+    Private Sub btnAbout_ClickButtonArea(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnAbout.ClickButtonArea
 
     End Sub
 
