@@ -461,7 +461,7 @@ Public Class MapGame
             'Draw latitude grid
             For longCount As Integer = Math.Round(MaxLatitude) \ intDensity To Math.Round(MinLatitude) \ intDensity
                 ' Parallels at plus or minus 90 degrees and beyond are skipped.
-                If Math.Abs(longCount * intDensity) < 90 Then
+                If Math.Abs(longCount * intDensity) < My.MySettings.MAX_LATITUDE Then
                     Dim intX1, intX2 As Long, intY1, intY2 As Long
                     intX1 = va.Longitude2Pixel(longCount * intDensity, _visibleArea.MidLongitude - 180)
                     intY1 = va.Latitude2Pixel(longCount * intDensity)

@@ -9,8 +9,8 @@ Public Class MapViewer
 		MyBase.SetStyle(ControlStyles.OptimizedDoubleBuffer Or ControlStyles.SupportsTransparentBackColor, True)
 		MyBase.SetStyle(ControlStyles.ResizeRedraw, True)
 		MyBase.TabStop = False
-		_visibleArea.MaxLatitude = 90
-		_visibleArea.MinLatitude = -90
+		_visibleArea.MaxLatitude = My.MySettings.MAX_LATITUDE
+		_visibleArea.MinLatitude = My.MySettings.MIN_LATITUDE
 		_visibleArea.Width = ClientSize.Width
 		_visibleArea.Height = ClientSize.Height
 	End Sub

@@ -137,7 +137,7 @@ Public Structure VisibleArea
 
         ' De går fan om y = 90 eller -90 då norr och söder pol ligger parallella med övre och undre sidan
         ' på programmets graffönster(pictureBox1) och går aldrig att beräkna.
-        If latitude = 90 OrElse latitude = -90 Then Return Width / 2
+        If latitude = My.MySettings.MAX_LATITUDE OrElse latitude = My.MySettings.MIN_LATITUDE Then Return Width / 2
 
         sngLatitudeFactor = LatitudeFactor
         ' Zero factors and zero latitude spans return 0 instead of dividing by zero.
@@ -161,7 +161,7 @@ Public Structure VisibleArea
         If sngHeight = 0 Then Return 0
 
         ' Input is clamped to -90..90 before conversion.
-        Dim sngLatitude As Double = Math.Min(Math.Max(latitude, -90), 90)
+        Dim sngLatitude As Double = Math.Min(Math.Max(latitude, My.MySettings.MIN_LATITUDE), My.MySettings.MAX_LATITUDE)
 
         Return Me.Height - Transpose(0, Me.Height, Me.MinLatitude, Me.MaxLatitude, sngLatitude)
     End Function
@@ -184,7 +184,7 @@ Public Structure VisibleArea
         Dim sngLatitude As Single = Me.Pixel2Lat(intY)
         Dim sngScreenRatio As Single = Me.Height / (Me.MaxLatitude - Me.MinLatitude)
 
-        If sngLatitude = 90 Or sngLatitude = -90 Then Return Me.MidLongitude
+        If sngLatitude = My.MySettings.MAX_LATITUDE Or sngLatitude = My.MySettings.MIN_LATITUDE Then Return Me.MidLongitude
 
         ' This is the inverse of Longitude2Pixel. The pole check above avoids dividing by a zero
         ' square root.
@@ -208,8 +208,8 @@ Public Structure VisibleArea
 
         ' Out-of-range rows are clamped to the poles, which Pixel2Longitude then treats as
         ' MidLongitude.
-        If sngLatitude > 90 Then sngLatitude = 90
-        If sngLatitude < -90 Then sngLatitude = -90
+        If sngLatitude > My.MySettings.MAX_LATITUDE Then sngLatitude = My.MySettings.MAX_LATITUDE
+        If sngLatitude < My.MySettings.MIN_LATITUDE Then sngLatitude = My.MySettings.MIN_LATITUDE
 
         Return sngLatitude
     End Function

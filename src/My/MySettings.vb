@@ -160,8 +160,8 @@ Namespace My
 
 		Public Const VERSIONMAJOR As String = "4.02"
 		Public Const VERSIONMINOR As String = "29"
-		Public Const MAX_LATITUTE As Int32 = 90
-		Public Const MIN_LATITUTE As Int32 = -90
+		Public Const MAX_LATITUDE As Int32 = 90
+		Public Const MIN_LATITUDE As Int32 = -90
 
 	End Class
 End Namespace
