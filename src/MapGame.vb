@@ -319,8 +319,8 @@ Public Class MapGame
         'Rivers
         Rivers.Clear()
         For Each e As MapRiver In map.Rivers
-            Dim e1 As ExerciseElement = ex.GetRiver(e.ID)
-            If Not e1 Is Nothing Then
+            Dim ee As ExerciseElement = ex.GetRiver(e.ID)
+            If Not ee Is Nothing Then
                 Rivers.Add(e)
             End If
         Next
@@ -423,13 +423,13 @@ Public Class MapGame
     Private Sub PaintGrid(ByVal g As Graphics)
         PaintGrid(10, Color.Aqua, g)
     End Sub
-    Private Sub PaintGrid(ByVal intDensity As Integer, ByVal intColor As Color, ByVal g As Graphics)
+    Private Sub PaintGrid(ByVal intDensity As Integer, ByVal gridColor As Color, ByVal g As Graphics)
         Try
             Dim grid As Pen = New Pen(Color.Green)
 
             'Define the visible part of the grid
-            Dim MaxLatitude As Single = Math.Max(-89, _visibleArea.MinLatitude)
-            Dim MinLatitude As Single = Math.Min(89, _visibleArea.MaxLatitude)
+            Dim bottomLatitude As Single = Math.Max(-89, _visibleArea.MinLatitude)
+            Dim topLatitude As Single = Math.Min(89, _visibleArea.MaxLatitude)
 
             'Define grid color and thickness
             grid.Color = Color.FromArgb(255, 36, 36, 132)
@@ -439,8 +439,7 @@ Public Class MapGame
 
             Dim va As VisibleArea = Me.VisibleArea
             'Draw longitude grid
-            For latCount As Integer = Math.Round(MaxLatitude) \ intDensity * 8 - 8 To Math.Round(MinLatitude) \ intDensity * 8 - 1 + 8
-                Dim offset As Integer = 0
+            For latCount As Integer = Math.Round(bottomLatitude) \ intDensity * 8 - 8 To Math.Round(topLatitude) \ intDensity * 8 - 1 + 8
                 ' These bounds use floating division, so the Integer loop variable rounds to even.
                 ' With MidLongitude 15 the bounds are -16.5 and 19.5, which become -16 and 20, so
                 ' meridians are drawn from -160 to 200 degrees.
@@ -453,21 +452,20 @@ Public Class MapGame
                     intY2 = va.Latitude2Pixel(latCount * intDensity / 8 + intDensity / 8)
                     intY2 += 1
 
-                    offset += 1
                     g.DrawLine(grid, intX1, intY1, intX2, intY2)
                 Next
             Next
 
             'Draw latitude grid
-            For longCount As Integer = Math.Round(MaxLatitude) \ intDensity To Math.Round(MinLatitude) \ intDensity
+            For latCount As Integer = Math.Round(bottomLatitude) \ intDensity To Math.Round(topLatitude) \ intDensity
                 ' Parallels at plus or minus 90 degrees and beyond are skipped.
-                If Math.Abs(longCount * intDensity) < My.MySettings.MAX_LATITUDE Then
+                If Math.Abs(latCount * intDensity) < My.MySettings.MAX_LATITUDE Then
                     Dim intX1, intX2 As Long, intY1, intY2 As Long
-                    intX1 = va.Longitude2Pixel(longCount * intDensity, _visibleArea.MidLongitude - 180)
-                    intY1 = va.Latitude2Pixel(longCount * intDensity)
+                    intX1 = va.Longitude2Pixel(latCount * intDensity, _visibleArea.MidLongitude - 180)
+                    intY1 = va.Latitude2Pixel(latCount * intDensity)
 
-                    intX2 = va.Longitude2Pixel(longCount * intDensity, _visibleArea.MidLongitude + 180)
-                    intY2 = va.Latitude2Pixel(longCount * intDensity)
+                    intX2 = va.Longitude2Pixel(latCount * intDensity, _visibleArea.MidLongitude + 180)
+                    intY2 = va.Latitude2Pixel(latCount * intDensity)
 
                     g.DrawLine(grid, intX1, intY1, intX2, intY2)
                 End If
