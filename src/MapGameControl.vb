@@ -496,12 +496,12 @@ Public Class MapGameControl
     ''' </summary>
     Protected Overrides Sub OnSizeChanged(ByVal e As EventArgs)
         If RefreshOnSizeChanged Then
-            Dim mapControl As MapGame = Me.Game
-            If Not mapControl Is Nothing Then
-                Dim area As VisibleArea = mapControl.VisibleArea
+            Dim currentGame As MapGame = Me.Game
+            If Not currentGame Is Nothing Then
+                Dim area As VisibleArea = currentGame.VisibleArea
                 area.Width = Me.ClientSize.Width
                 area.Height = Me.ClientSize.Height
-                mapControl.VisibleArea = area
+                currentGame.VisibleArea = area
                 UpdateWrongAnswerLabel()
             End If
         End If
@@ -514,9 +514,9 @@ Public Class MapGameControl
     ''' current client size, then repaints everything.
     ''' </summary>
     Public Overrides Sub RefreshGameGraphicsValues()
-        Dim mapControl As MapGame = Me.Game
-        If Not mapControl Is Nothing Then
-            Dim currentExercise As Exercise = mapControl.Exercise
+        Dim currentGame As MapGame = Me.Game
+        If Not currentGame Is Nothing Then
+            Dim currentExercise As Exercise = currentGame.Exercise
             If Not currentExercise Is Nothing Then
                 Dim area As New VisibleArea
                 area.MaxLatitude = currentExercise.dblMaxLat
@@ -525,7 +525,7 @@ Public Class MapGameControl
                 area.Width = Me.ClientSize.Width
                 area.Height = Me.ClientSize.Height
 
-                mapControl.VisibleArea = area
+                currentGame.VisibleArea = area
                 Invalidate()
             End If
         End If
@@ -539,9 +539,9 @@ Public Class MapGameControl
     ''' missing.
     ''' </summary>
     Private Sub UpdateWrongAnswerLabel()
-        Dim mapControl As MapGame = Me.Game
+        Dim currentGame As MapGame = Me.Game
         Dim label As GameLabel = Me.WrongAnswerLabel
-        If mapControl Is Nothing OrElse label Is Nothing OrElse _lastWrongElement Is Nothing OrElse _wrongAnswerLocation Is Nothing Then
+        If currentGame Is Nothing OrElse label Is Nothing OrElse _lastWrongElement Is Nothing OrElse _wrongAnswerLocation Is Nothing Then
             Return
         End If
 
@@ -549,14 +549,13 @@ Public Class MapGameControl
         Using g As Graphics = CreateGraphics()
             labelSize = label.GetSize(g)
         End Using
-        Dim labelCenter As PointF = New PointF(CSng(mapControl.VisibleArea.Longitude2Pixel(_wrongAnswerLocation.Latitude, _wrongAnswerLocation.Longitude)), _
-            CSng(mapControl.VisibleArea.Latitude2Pixel(_wrongAnswerLocation.Latitude)))
+        Dim labelCenter As PointF = New PointF(currentGame.VisibleArea.Longitude2Pixel(_wrongAnswerLocation.Latitude, _wrongAnswerLocation.Longitude), _
+            currentGame.VisibleArea.Latitude2Pixel(_wrongAnswerLocation.Latitude))
 
         Dim labelBounds As New RectangleF(labelCenter.X - labelSize.Width / 2, labelCenter.Y - labelSize.Height / 2, labelSize.Width, labelSize.Height)
 
-        Dim bounds As Object = labelBounds
         Const FeatherSize As Single = 2
-        bounds.Inflate(FeatherSize, FeatherSize)
+        labelBounds.Inflate(FeatherSize, FeatherSize)
 
         ' This is an exact type match, so subclasses of MapCity take the general placement. A
         ' found city gets the label shifted left by a third of its width at the city's Y. Any
@@ -568,15 +567,15 @@ Public Class MapGameControl
                 city.Status = GameElementStatus.Found2 Or _
                 city.Status = GameElementStatus.Found3 Or _
                 city.Status = GameElementStatus.Found4 Then
-                bounds.Location = New PointF(CSng(city.X - bounds.Width / 3), city.Y)
+                labelBounds.Location = New PointF(city.X - labelBounds.Width / 3, city.Y)
             Else
-                bounds.Location = New PointF(CSng(city.X - bounds.Width / 2), city.Y + 6)
+                labelBounds.Location = New PointF(city.X - labelBounds.Width / 2, city.Y + 6)
             End If
 
             ClearWrongAnswerLabel()
         End If
 
-        label.Bounds = bounds
+        label.Bounds = labelBounds
     End Sub
 
     ''' <summary>
