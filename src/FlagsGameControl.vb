@@ -115,7 +115,6 @@ Public Class FlagsGameControl
         If currentGame IsNot Nothing Then
             Dim colCount As Byte = currentGame.MaximumColumns
             Dim rowCount As Byte = currentGame.MaximumRows
-            Dim flagCount As Integer = CInt(rowCount) * colCount
 
             Dim flags As List(Of Flag) = currentGame.Flags
             Dim numFlags As Integer = flags.Count
@@ -225,16 +224,13 @@ Public Class FlagsGameControl
                 ' 120.
                 For j As Integer = 1 To colCount - 1
                     gridLeft += colWidth
-                    Dim x1 As Single = gridLeft
-                    g.DrawLine(p, gridLeft, gridTop, x1, gridBottom)
+                    g.DrawLine(p, gridLeft, gridTop, gridLeft, gridBottom)
                 Next
                 gridLeft = area.X
                 gridRight = area.Right
                 For j As Integer = 1 To rowCount - 1
                     gridTop += rowHeight
-                    Dim y1 As Single = gridTop
-                    Dim y2 As Single = y1
-                    g.DrawLine(p, gridLeft, gridTop, gridRight, y2)
+                    g.DrawLine(p, gridLeft, gridTop, gridRight, gridTop)
                 Next
             End Using
         End If
