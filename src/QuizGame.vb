@@ -105,13 +105,13 @@ Public Class QuizGame
 
     Protected Overrides Sub Initialize()
 
-        Dim counties = QuizCountries
+        Dim countries = QuizCountries
 
         For Each c In Exercise.QuizCountries
             ' Every exercise country starts as InExercise with the matching colour.
             c.Status = GameElementStatus.InExercise
             UpdateElementBackColor(c)
-            counties.Add(c)
+            countries.Add(c)
         Next
     End Sub
 
@@ -130,11 +130,11 @@ Public Class QuizGame
         Dim questions = Me.Questions
         Dim questionsLeft As Integer = questions.Count
         If questionsLeft > 0 Then
-            Dim qi As Integer = Randomizer.[Next](questionsLeft)
+            Dim qi As Integer = Randomizer.Next(questionsLeft)
             Dim q = questions(qi)
 
             ' Next(11) gives 0 to 10, so Mod 2 yields 0 in six draws of eleven and 1 in five.
-            _quizMode = Randomizer.[Next](11) Mod 2
+            _quizMode = Randomizer.Next(11) Mod 2
 
             Dim c = DirectCast(q.Element, QuizCountry)
             c.QuizMode = _quizMode
@@ -142,16 +142,16 @@ Public Class QuizGame
             UpdateElementBackColor(c)
             Select Case _quizMode
                 Case QuizMode.Capital
-                    q.Text = [String].Format("{0} {1} {2}", Languages.Item("LANG_13"), c.Name, Languages.Item("LANG_14"))
+                    q.Text = String.Format("{0} {1} {2}", Languages.Item("LANG_13"), c.Name, Languages.Item("LANG_14"))
                 Case QuizMode.Country
-                    q.Text = [String].Format("{0} {1}", c.CapitalName, Languages.Item("LANG_10"))
+                    q.Text = String.Format("{0} {1}", c.CapitalName, Languages.Item("LANG_10"))
             End Select
 
             For N As Integer = 0 To _answerOptions.Count - 1
                 _answerOptions(N) = Nothing
             Next
             ' The right answer goes into a random slot.
-            Dim oi As Integer = Randomizer.[Next](CInt(NumberOfAnswers))
+            Dim oi As Integer = Randomizer.Next(NumberOfAnswers)
             _answerOptions(oi) = c
 
             Dim otherOptions As New List(Of Integer)()
@@ -170,19 +170,19 @@ Public Class QuizGame
                 ' Ends after the first draw of another country. If that country is already an
                 ' option, the slot stays free for the next outer pass.
                 While ci = currentCI AndAlso _answerOptions.Contains(c2)
-                    ci = Randomizer.[Next](QuizCountries.Count)
+                    ci = Randomizer.Next(QuizCountries.Count)
                     If ci <> currentCI Then
                         c2 = QuizCountries(ci)
                         If Not _answerOptions.Contains(c2) Then
                             ' Slots are filled from the last free one backwards.
-                            Dim i As Object = otherOptions.Count - 1
+                            Dim i As Integer = otherOptions.Count - 1
 
                             c2.Status = GameElementStatus.InExercise
                             UpdateElementBackColor(c2)
                             ' Options take the question's mode, as the right answer did.
                             c2.QuizMode = _quizMode
-                            _answerOptions(otherOptions(CInt(i))) = c2
-                            otherOptions.RemoveAt(CInt(i))
+                            _answerOptions(otherOptions(i)) = c2
+                            otherOptions.RemoveAt(i)
                         End If
                     End If
                 End While
@@ -233,7 +233,7 @@ Public Class QuizGame
         If e IsNot Nothing Then
             Select Case e.Status
                 Case GameElementStatus.Default
-                    e.BackColor = ColorTable.QuizColors.[Default]
+                    e.BackColor = ColorTable.QuizColors.Default
                     Return
                 Case GameElementStatus.InExercise
                     e.BackColor = ColorTable.QuizColors.InExercise
