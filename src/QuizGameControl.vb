@@ -35,11 +35,11 @@ Public Class QuizGameControl
             Dim numOfAnswerOptions As Byte = g.NumberOfAnswers
             Dim rr As New RectangleF()
             Dim ra As New RectangleF()
-            Dim leftMargin As Single = 10.0F
+            Dim margin As Single = 10.0F
 
             rr.X = rc.X
-            rr.Y = rc.Y + leftMargin
-            rr.Height = (rc.Height - (numOfAnswerOptions + 1) * leftMargin) / numOfAnswerOptions
+            rr.Y = rc.Y + margin
+            rr.Height = (rc.Height - (numOfAnswerOptions + 1) * margin) / numOfAnswerOptions
             rr.Width = QuizGame.CounterLabelWidth
 
             ra.X = rr.Right
@@ -60,7 +60,7 @@ Public Class QuizGameControl
                 End If
 
                 ' The next row starts one gap below this one.
-                rr.Y = rr.Bottom + leftMargin
+                rr.Y = rr.Bottom + margin
                 ra.Y = rr.Y
 
             Next
@@ -70,7 +70,6 @@ Public Class QuizGameControl
 
     Protected Overrides Sub OnMouseMove(ByVal e As MouseEventArgs)
         Dim qc As QuizCountry = Nothing
-        Dim d = 3.0F
 
         ' Without a game there are no options, and before the first question the slots are empty.
         Dim quiz As QuizGame = TryCast(Game, QuizGame)
@@ -141,7 +140,7 @@ Public Class QuizGameControl
                         End If
                         ' Add an answer to the country
                         Dim answer = New GameAnswer(qc)
-                        CType(q, Seterra.GameQuestion).Answers.Add(answer)
+                        q.Answers.Add(answer)
                         q.UpdateCorrectAnswer()
 
                         g.UpdateElementStatus(q, qc)
@@ -165,10 +164,10 @@ Public Class QuizGameControl
                             If My.Settings.CustomSettings.Music Then
                                 Sounds.Good.Play()
                             End If
-                            Dim topScorForm As ExerciseTopScoreForm = GetTopScoreForm()
-                            topScorForm.lblExercise.Text = g.Exercise.Name
-                            topScorForm.ScoreInEdit = score
-                            topScorForm.ShowDialog(Me)
+                            Dim topScoreForm As ExerciseTopScoreForm = GetTopScoreForm()
+                            topScoreForm.lblExercise.Text = g.Exercise.Name
+                            topScoreForm.ScoreInEdit = score
+                            topScoreForm.ShowDialog(Me)
                         End If
                         Return
                     Else
@@ -188,7 +187,7 @@ Public Class QuizGameControl
                                                 Sounds.Rassel.Play()
                                             End If
                                             Dim answer As GameAnswer = New GameAnswer(c)
-                                            CType(q, Seterra.GameQuestion).Answers.Add(answer)
+                                            q.Answers.Add(answer)
                                             ' Select the other country by marking it
                                             c.Status = GameElementStatus.Highlight1
                                             g.UpdateElementStatus(q, c)
