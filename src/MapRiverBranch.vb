@@ -59,13 +59,13 @@ Public Class MapRiverBranch
 
             If (vArea.IsValid) Then
                 Dim pixelPoints As New List(Of Point)
-                For Each mran As MapPoint In Me.Points
+                For Each latlong As MapPoint In Me.Points
                     ' Null points are skipped here.
-                    If Not IsNothing(mran) Then
+                    If Not IsNothing(latlong) Then
                         Dim mp As New Point
 
-                        mp.X = vArea.Longitude2Pixel(mran.Latitude, mran.Longitude)
-                        mp.Y = vArea.Latitude2Pixel(mran.Latitude)
+                        mp.X = vArea.Longitude2Pixel(latlong.Latitude, latlong.Longitude)
+                        mp.Y = vArea.Latitude2Pixel(latlong.Latitude)
 
                         pixelPoints.Add(mp)
                     End If
