@@ -10,22 +10,18 @@ Public Structure MapRegionInfo
     ''' Example: 170..-170 becomes -180..-170 and 170..180. The argument box is never split.
     ''' </summary>
     Public Function Intersects(ByVal mri As MapRegionInfo)
-        Dim minLong As Double = MinLongitude
-        Dim maxLong As Double = MaxLongitude
+        Dim otherArea As RectangleF = RectangleF.FromLTRB(mri.MinLongitude, mri.MinLatitude, mri.MaxLongitude, mri.MaxLatitude)
+        Dim area As RectangleF
 
-
-        Dim area2 As RectangleF = RectangleF.FromLTRB(mri.MinLongitude, mri.MinLatitude, mri.MaxLongitude, mri.MaxLatitude)
-        Dim area1 As RectangleF
-
-        If (minLong <= maxLong) Then
-            area1 = RectangleF.FromLTRB(minLong, MinLatitude, maxLong, MaxLatitude)
-            Return area1.IntersectsWith(area2)
+        If (MinLongitude <= MaxLongitude) Then
+            area = RectangleF.FromLTRB(MinLongitude, MinLatitude, MaxLongitude, MaxLatitude)
+            Return area.IntersectsWith(otherArea)
         Else
-            area1 = RectangleF.FromLTRB(-180, MinLatitude, maxLong, MaxLatitude)
-            If (area1.IntersectsWith(area2)) Then Return True
+            area = RectangleF.FromLTRB(-180, MinLatitude, MaxLongitude, MaxLatitude)
+            If (area.IntersectsWith(otherArea)) Then Return True
 
-            area1 = RectangleF.FromLTRB(minLong, MinLatitude, 180, MaxLatitude)
-            Return area1.IntersectsWith(area2)
+            area = RectangleF.FromLTRB(MinLongitude, MinLatitude, 180, MaxLatitude)
+            Return area.IntersectsWith(otherArea)
         End If
     End Function
 End Structure
