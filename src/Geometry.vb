@@ -8,39 +8,39 @@ Public Class Geometry
         If s1 = s2 Then Return GetDistance(p, s1)
 
         ' Create s2 relative to s1
-        Dim RelS As Vector
-        RelS.X = s2.X - s1.X
-        RelS.Y = s2.Y - s1.Y
+        Dim refS As Vector
+        refS.X = s2.X - s1.X
+        refS.Y = s2.Y - s1.Y
 
         ' Create P relative to s1
-        Dim Refp As Vector
-        Refp.X = p.X - s1.X
-        Refp.Y = p.Y - s1.Y
+        Dim refP As Vector
+        refP.X = p.X - s1.X
+        refP.Y = p.Y - s1.Y
 
         ' Determine if angle between refP and refS exceeds 90 degrees
-        Dim Angle As Double = Vector.AngleBetween(Refp, RelS)
+        Dim Angle As Double = Vector.AngleBetween(refP, refS)
         ' Past 90 degrees either way, p lies behind s1, so s1 is the nearest point.
         If Angle > 90 OrElse Angle < -90 Then
             ' Distance between s1 and p is the shortest
-            Return Refp.Length
-        ElseIf (Angle = 0) AndAlso Refp.Length <= RelS.Length Then
+            Return refP.Length
+        ElseIf (Angle = 0) AndAlso refP.Length <= refS.Length Then
             ' p is on s1 - s2
             Return 0
         Else
             Dim refV As New Vector
 
             ' Determine the point v, which is the extension of s, that creates a perpendicular line from the given point.
-            refV.X = RelS.X * ((Refp * RelS) / (RelS * RelS))
-            refV.Y = RelS.Y * ((Refp * RelS) / (RelS * RelS))
+            refV.X = refS.X * ((refP * refS) / (refS * refS))
+            refV.Y = refS.Y * ((refP * refS) / (refS * refS))
 
             ' Is the point of intersection (v) further away from s1 than s2?
-            If refV.Length > RelS.Length Then
+            If refV.Length > refS.Length Then
                 ' Yes, then what we want is the distance between s2 and p
                 Return GetDistance(p, s2)
             Else
                 ' No, then what we want is the distance between refV and refP
                 ' since the line between refV and refP is perpendicular to the line between  s1 and s2.
-                Return (Refp - refV).Length
+                Return (refP - refV).Length
             End If
         End If
     End Function
