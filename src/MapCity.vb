@@ -70,7 +70,7 @@ Public Class MapCity
     ''' Stacks on MapElement.BackColor, which is already 10% lighter in highlight mode. Highlight2
     ''' adds 30% more.
     ''' </summary>
-    Public ReadOnly Property BackColorWithHightlight As Color
+    Public ReadOnly Property BackColorWithHighlight As Color
         Get
             Dim c As Color = BackColor
 
@@ -205,7 +205,7 @@ Public Class MapCity
                 If (UseLabel) And ((Status = GameElementStatus.InExercise) Or (Status = GameElementStatus.Highlight1)) Then
                     bgColor = Color.White
                 Else
-                    bgColor = BackColorWithHightlight
+                    bgColor = BackColorWithHighlight
                 End If
 
                 Using br As New SolidBrush(bgColor)
